@@ -705,6 +705,7 @@ Namespace Client.Common
                 Else
                     _totalBytes = -1
                 End If
+                RaiseEvent DownloadInitialized()
 
 
                 ' *********************************************************************************
@@ -743,6 +744,9 @@ Namespace Client.Common
                 ' *********************************************************************************
                 '   Close all objects and return to base
                 ' *********************************************************************************
+
+                m_ElapsedTimeInMilliSeconds = Now.Subtract(m_timerStart).TotalMilliseconds
+                m_TransferRate = _totalBytesRead / (m_ElapsedTimeInMilliSeconds / 1000)
 
                 ' Close the file streams once we're done
                 remoteStream.Close()

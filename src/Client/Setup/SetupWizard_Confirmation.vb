@@ -42,6 +42,9 @@ Partial Public Class SetupWizard_Confirmation
         If oNetwork.rbIE.Checked Then
             sConnectionSummary = "Use the same connection settings as Internet Explorer."
         End If
+        If oNetwork.rbManual.Checked Then
+            sConnectionSummary = "Use the proxy server " & oNetwork.txtProxy.Text & " on port " & oNetwork.txtPort.Text & "."
+        End If
 
         ' Put them all together
         Dim sOptionsSummary As String = "Destination location:" & vbNewLine & sIndent & sPath & vbNewLine & vbNewLine & "Internet connection method:" & vbNewLine & sIndent & sConnectionSummary & vbNewLine & vbNewLine

@@ -48,7 +48,13 @@ Public Class SetupWizard_ConnectionTest
             End If
         End If
 
-        If Not _downloadHelper.DownloadFile("test.txt", String.Empty, String.Empty, iErrNum, sErrSrc, sErrDesc, "") Then
+        ' DownloadHelper reports a failed download by throwing, which takes the failure branch too.
+        Dim blnDownloaded As Boolean = False
+        Try
+            blnDownloaded = _downloadHelper.DownloadFile("test.txt", String.Empty, String.Empty, iErrNum, sErrSrc, sErrDesc, "")
+        Catch ex As Exception
+        End Try
+        If Not blnDownloaded Then
             If Not _downloadHelper.UserCancelled Then
                 MsgBox("The internet connection test failed. " & _
                        "Please review your internet connection settings and try again.", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "Internet test completed")

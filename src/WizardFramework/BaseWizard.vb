@@ -51,8 +51,10 @@ Public Class BaseWizard
         SuspendLayout()
 
         wizardTop.Bounds = New Rectangle(0, 0, 488, 66)
+        lblTitle.Name = "lblTitle"
         lblTitle.Bounds = New Rectangle(16, 10, 400, 18)
         lblTitle.Font = New Font("Microsoft Sans Serif", 8.25!, FontStyle.Bold)
+        lblDescription.Name = "lblDescription"
         lblDescription.Bounds = New Rectangle(32, 30, 392, 32)
         picLogo.Bounds = New Rectangle(432, 9, 48, 48)
         lblTitle.BackColor = Color.Transparent

@@ -113,7 +113,7 @@ Public Module ClientServicesServer
     End Function
 
     Private Function SoapFault(ByVal message As String) As Byte()
-        Return Envelope("<soap:Fault><faultcode>soap:Client</faultcode><faultstring>" & XmlText(message) & "</faultstring></soap:Fault>")
+        Return Envelope("<soap:Fault><faultcode>soap:Client</faultcode><faultstring>" & XmlText(message) & "</faultstring><detail /></soap:Fault>")
     End Function
 
     Private Function Envelope(ByVal body As String) As Byte()

@@ -18,7 +18,7 @@ Public Class SetupWizard_Network
 
     Private blnConnectionTestCompleted As Boolean = False
     Private blnTestFailed As Boolean = False
-    Private Sub rb_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rb_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbManual.CheckedChanged, rbIE.CheckedChanged, rbDirect.CheckedChanged
         blnConnectionTestCompleted = False
     End Sub
 

@@ -6,6 +6,10 @@ Imports BelsaVio.WizardFramework
 
 Public Class CommonTests
 
+    Public Sub New()
+        UseProxy(ServerPort)
+    End Sub
+
     <Fact>
     Public Sub ConversionGivesUnitsAndWording()
         Threading.Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture

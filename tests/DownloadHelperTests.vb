@@ -3,6 +3,10 @@ Imports BelsaVio.Client.Common
 
 Public Class DownloadHelperTests
 
+    Public Sub New()
+        UseProxy(ServerPort)
+    End Sub
+
     Private Shared Function Helper() As DownloadHelper
         Return New DownloadHelper("http://updates.example/client/install/docs", "C:\Downloads")
     End Function

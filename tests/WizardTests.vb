@@ -6,6 +6,10 @@ Imports BelsaVio.WizardFramework
 
 Public Class WizardTests
 
+    Public Sub New()
+        UseProxy(ServerPort)
+    End Sub
+
     Private Shared ReadOnly Order() As String = {"Introduction", "License", "Path", "Network", "AdditionalTasks", "Confirmation", "Installation", "Finish"}
 
     <Fact>
@@ -182,6 +186,19 @@ Public Class WizardTests
                       Assert.False(Find(Of Button)(wizard, "next").Visible)
                   End Sub)
         Assert.False(Directory.Exists("C:\Failed"))
+    End Sub
+
+    <Fact>
+    Public Sub CancelStopsAnInstallationUnderWay()
+        RunWizard(Sub(wizard)
+                      Choose(wizard, "C:\Cancelled\BelsaVio", "rbIE")
+                      wizard.BeginInvoke(Sub() Click(wizard, "cancel"))
+                      wizard.ShowStep("Installation", BaseWizard.StepDirection.Forward)
+                      Assert.True(wizard.IsDisposed)
+                      Assert.Empty(Captions)
+                  End Sub)
+        Assert.False(File.Exists("C:\Cancelled\BelsaVio\docs\help.txt"))
+        Assert.NotEqual("C:\Cancelled\BelsaVio", Registry.LocalMachine.OpenSubKey("SOFTWARE\BelsaVio").GetValue("InstallationPath"))
     End Sub
 
     <Fact>

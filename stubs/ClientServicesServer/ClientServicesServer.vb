@@ -42,7 +42,14 @@ Public Module ClientServicesServer
                                                    Catch ex As Exception
                                                        Exit Do
                                                    End Try
-                                                   Threading.ThreadPool.QueueUserWorkItem(Sub() Answer(client, root))
+                                                   Threading.ThreadPool.QueueUserWorkItem(Sub()
+                                                                                              Try
+                                                                                                  Answer(client, root)
+                                                                                              Catch ex As Exception
+                                                                                                  ' A client that goes away mid-answer, as a cancelled download does.
+                                                                                                  Console.Error.WriteLine(ex.Message)
+                                                                                              End Try
+                                                                                          End Sub)
                                                Loop
                                            End Sub)
         worker.IsBackground = True

@@ -38,11 +38,26 @@ Public Class SetupWizard_Installation
         Wizard.[next].Visible = False
         Cancel = False
 
-        If Install() Then
+        AddHandler Wizard.Closing, AddressOf Wizard_Closing
+        Dim blnInstalled As Boolean = Install()
+        RemoveHandler Wizard.Closing, AddressOf Wizard_Closing
+
+        If blnInstalled Then
             Wizard.ShowStep(NextStep, BaseWizard.StepDirection.Forward)
-        ElseIf Not Cancel Then
+        ElseIf Cancel Then
+            Wizard.Close()
+        Else
             Wizard.back.Enabled = True
         End If
+    End Sub
+
+    ''' <summary>
+    ''' While installing, closing the wizard only sets Cancel; the wizard closes once the
+    ''' installation has stopped. Closed inside the progress handler's DoEvents, its message loop
+    ''' would not end (seen under Mono).
+    ''' </summary>
+    Private Sub Wizard_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+        e.Cancel = True
     End Sub
 
     Private Function Install() As Boolean

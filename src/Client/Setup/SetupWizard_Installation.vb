@@ -116,7 +116,6 @@ Public Class SetupWizard_Installation
             Try
                 If Not _downloadHelper.DownloadFile(sLocalPath, oFile.URL, True) Then Return False
             Catch ex As Exception
-                If Cancel Then Return False
                 MsgBox(String.Format("Setup could not download {0}: {1}", oFile.URL, ex.Message), MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, "Installation failed")
                 Return False
             End Try

@@ -48,6 +48,38 @@ Public Class DownloadHelperTests
         Assert.True(dl.DownloadFile("C:\Other\copy.txt", "http://cms.belsavio.com/client/install/belsavio.ini", True))
         Assert.Equal("[Client]" & vbLf, File.ReadAllText("C:\Other\copy.txt"))
         Assert.False(File.Exists("C:\Other\belsavio.ini"))
+        File.WriteAllText("C:\Other\copy.txt", "old")
+        Assert.Equal("File already exists", Assert.ThrowsAny(Of Exception)(Function() dl.DownloadFile("C:\Other\copy.txt", "http://cms.belsavio.com/client/install/belsavio.ini", False)).Message)
+        Assert.Equal("old", File.ReadAllText("C:\Other\copy.txt"))
+    End Sub
+
+    <Fact>
+    Public Sub CompletesWhenTheServerGivesNoDate()
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        listener.Start()
+        Dim server As Task = Task.Run(Sub()
+                                          Using client As Net.Sockets.TcpClient = listener.AcceptTcpClient()
+                                              Dim stream As Net.Sockets.NetworkStream = client.GetStream()
+                                              Dim request As New StreamReader(stream)
+                                              Do While request.ReadLine() <> ""
+                                              Loop
+                                              Dim response() As Byte = Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Length: 5" & vbCrLf & "Connection: close" & vbCrLf & vbCrLf & "fresh")
+                                              stream.Write(response, 0, response.Length)
+                                          End Using
+                                      End Sub)
+        Dim dl As DownloadHelper = Helper()
+        dl.ProxyType = DownloadHelper.ProxySetting.Manual
+        dl.ProxyAddress = "127.0.0.1"
+        dl.ProxyPort = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
+        Dim completed As String = ""
+        AddHandler dl.DownloadComplete, Sub(successful, cancelled) completed &= successful & "," & cancelled
+        Try
+            Assert.True(dl.DownloadFile("undated.txt", "", ""))
+            Assert.Equal("True,False", completed)
+            Assert.Equal("fresh", File.ReadAllText("C:\Downloads\undated.txt"))
+        Finally
+            listener.Stop()
+        End Try
     End Sub
 
     <Fact>

@@ -121,13 +121,18 @@ Public Class WizardTests
         RunWizard(Sub(wizard)
                       Choose(wizard, "C:\Apps", "rbManual", DeadPort)
                       wizard.ShowStep("Network", BaseWizard.StepDirection.Forward)
+                      Find(Of TextBox)(wizard, "txtPort").Text = ""
+                      Answer("OK")
+                      Click(wizard, "next")
+                      Assert.Same(wizard.GetStep("Network"), CurrentStep(wizard))
+                      Find(Of TextBox)(wizard, "txtPort").Text = DeadPort.ToString()
                       Answer("Yes", "OK")
                       Click(wizard, "next")
                       Assert.Same(wizard.GetStep("Network"), CurrentStep(wizard))
                       Answer("No")
                       Click(wizard, "next")
                       Assert.Same(wizard.GetStep("Network"), CurrentStep(wizard))
-                      Assert.Equal({"Run the connection test?", "Internet test completed", "Connection failed!"}, Captions)
+                      Assert.Equal({"Invalid port!", "Run the connection test?", "Internet test completed", "Connection failed!"}, Captions)
 
                       Captions.Clear()
                       Find(Of RadioButton)(wizard, "rbDirect").Checked = True

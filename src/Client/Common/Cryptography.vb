@@ -25,11 +25,13 @@ Namespace Client.Common
             ' Open the file
             file = System.IO.File.OpenRead(filePath)
 
-            ' Caluclate the hash from the file
-            hash = csp.ComputeHash(file)
-
-            ' Dispose the filestream
-            file.Close()
+            Try
+                ' Caluclate the hash from the file
+                hash = csp.ComputeHash(file)
+            Finally
+                ' Dispose the filestream, also when reading it fails
+                file.Close()
+            End Try
 
             Return BitConverter.ToString(hash).Replace("-", String.Empty).ToLower
 

@@ -186,8 +186,9 @@ Namespace Client.Common
                     Dim estTimeLeft As Long
                     ' Total bytes over the rate gives the whole duration, and the time already
                     ' spent is subtracted from it. For example, 10,000,000 bytes at 500,000 B/s is
-                    ' 20 s; with 4 s elapsed this gives 16. An overshoot is clamped to 0.
-                    If ts.TotalMilliseconds > 3000 Then
+                    ' 20 s; with 4 s elapsed this gives 16. An overshoot is clamped to 0. An unknown
+                    ' size leaves the time unknown too.
+                    If ts.TotalMilliseconds > 3000 And _totalBytes <> -1 Then
                         estTimeLeft = CLng(_totalBytes / averageTransRate - ts.TotalSeconds)
                         If estTimeLeft < 0 Then estTimeLeft = 0
                     Else
@@ -504,7 +505,11 @@ Namespace Client.Common
 
                 ' If the remote and local filenames are the same ((99.9% sure they must be,
                 ' if we want to guarantee the server file is not renamed or overwritten with junk)
-                ' then just fire the overloaded version
+                ' then just fire the overloaded version. Without overwriting, a file that already has
+                ' the local name stays, as one with the remote name does below.
+                If Not m_OverwriteIfExists And UCase(strLocalFileName) <> UCase(strRemoteFileName) And System.IO.File.Exists(strLocalPath & strLocalFileName) Then
+                    Err.Raise(58, "DownloadHelper >> DownloadFile", "File already exists")
+                End If
                 DownloadFile = DownloadFile(strRemoteFileName, strPageAuthName, strPageAuthPassword, Return_ErrNum, Return_ErrSrc, Return_ErrDesc)
 
                 ' Ok, now if the names weren't the same, force it to be
@@ -722,24 +727,32 @@ Namespace Client.Common
                 m_timerStart = Now
 
 
-                Do While Not m_blnCancel
+                Try
+                    Do While Not m_blnCancel
 
-                    ' Read the next chunk of file from the buffer
-                    Dim iCount As Long = remoteStream.Read(bytesIn, 0, m_BufferSize)
+                        ' Read the next chunk of file from the buffer
+                        Dim iCount As Long = remoteStream.Read(bytesIn, 0, m_BufferSize)
 
-                    ' No more? DL is done!
-                    If iCount <= 0 Then Exit Do
+                        ' No more? DL is done!
+                        If iCount <= 0 Then Exit Do
 
-                    ' Add amount transfered in this block to the transfer count
-                    _totalBytesRead += iCount
+                        ' Add amount transfered in this block to the transfer count
+                        _totalBytesRead += iCount
 
-                    ' Write the data to the file
-                    localFile.Write(bytesIn, 0, CType(iCount, Integer))
+                        ' Write the data to the file
+                        localFile.Write(bytesIn, 0, CType(iCount, Integer))
 
-                    ' Raise event for progressbar updating
-                    OnDownloadProgress(Now)
+                        ' Raise event for progressbar updating
+                        OnDownloadProgress(Now)
 
-                Loop
+                    Loop
+                Catch
+                    ' A failed read or write closes both streams, so the local file is not left
+                    ' locked.
+                    remoteStream.Close()
+                    localFile.Close()
+                    Throw
+                End Try
 
                 ' *********************************************************************************
                 '   Close all objects and return to base
@@ -756,9 +769,9 @@ Namespace Client.Common
                 localFile = Nothing
 
                 ' If it wasn't cancelled, adjust the file dates to match up with the source file dates
-                If m_blnCancel = False Then
+                If m_blnCancel = False And uResponse.Headers("Last-Modified") <> "" Then
                     ' Copies the server's modification time onto the local file, and only for
-                    ' completed downloads.
+                    ' completed downloads that the server dates.
                     System.IO.File.SetLastWriteTime(localTarget, CDate(uResponse.Headers("Last-Modified")))
                 End If
 

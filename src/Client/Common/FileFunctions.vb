@@ -103,9 +103,10 @@ Public Class FileFunctions
     Public Function AddPaths(ByVal ParamArray sPaths() As String) As String
         Dim sTemp As String
         ' Joining then collapsing doubled slashes lets parts carry their own slashes: ("C:\a\",
-        ' "b") gives "C:\a\\b", then "C:\a\b".
+        ' "b") gives "C:\a\\b", then "C:\a\b". The first character is left as it is, so a network
+        ' path keeps its leading "\\".
         sTemp = String.Join("\", sPaths)
-        Return sTemp.Replace("\\", "\")
+        Return Left(sTemp, 1) & Mid(sTemp, 2).Replace("\\", "\")
     End Function
 
     Public Function CreateShortCut(ByVal LocationToCreate As String, _
@@ -120,7 +121,7 @@ Public Class FileFunctions
             Dim shortCut As IWshRuntimeLibrary.WshShortcut = shell.CreateShortcut(Path.Combine(LocationToCreate, ShortcutName & ".lnk"))
             With shortCut
                 .TargetPath = TargetPath
-                .WindowStyle = 1
+                .WindowStyle = WindowStyle
                 .Description = Description
                 .WorkingDirectory = WorkingDirectory
                 .Save()
@@ -197,8 +198,8 @@ Public Class FileFunctions
         SHFileOp.lpszProgressTitle = "Sending " & strFileName & " to " & _
                "the Recycle Bin"
         Try
-            SHFileOperation(SHFileOp)
-            bProcess = True
+            ' SHFileOperation returns 0 on success and an error code otherwise.
+            bProcess = (SHFileOperation(SHFileOp) = 0)
         Catch ex As Exception
             ' If oops, return false
             bProcess = False
@@ -237,7 +238,7 @@ Public Class FileFunctions
     End Function
 
     ''' <summary>
-    ''' Returns True when the exclusive open succeeds or fails for any other reason; False only when
+    ''' Returns False when the exclusive open succeeds or fails for any other reason; True only when
     ''' the message says the file is used by another process. The match relies on the English
     ''' message text.
     ''' </summary>
@@ -248,13 +249,13 @@ Public Class FileFunctions
             ' OpenOrCreate creates the file if it is missing.
             Dim sTmp As New System.IO.FileStream(strFileName, System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.Write, System.IO.FileShare.None)
             sTmp.Close()
-            bResults = True
+            bResults = False
         Catch ex As Exception
             ErrMessage = ex.Message
             If InStr(ErrMessage, "used by another process") > 0 Then
-                bResults = False
-            Else
                 bResults = True
+            Else
+                bResults = False
             End If
         End Try
         Return bResults
@@ -399,8 +400,9 @@ Public Class FileFunctions
         Dim sExtension As String = fTmp.Extension
         Dim sPath As String = fTmp.DirectoryName
         Dim sFileName As String = fTmp.FullName.Substring(0, fTmp.FullName.Length - sExtension.Length)
-        ' Drops the folder and its separator: "C:\a\b.txt" gives "b".
-        sFileName = sFileName.Substring(sPath.Length + 1)
+        ' Drops the folder and its separator: "C:\a\b.txt" gives "b", and "C:\b.txt", whose folder
+        ' already ends in one, gives "b" too.
+        sFileName = sFileName.Substring(sPath.TrimEnd(Path.DirectorySeparatorChar).Length + 1)
         Return sFileName
     End Function
 

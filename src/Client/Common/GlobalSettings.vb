@@ -45,38 +45,39 @@ Public Class GlobalSettings
 #Region " Functions "
     Private Shared Function GetApplicationProxy() As WebProxy
         ' Read-only key HKLM\SOFTWARE\<application name>; if it is absent no proxy is used.
-        Dim oRegKey As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\" & _applicationName, False)
-        If Not oRegKey Is Nothing Then
-            'Grab the proxy type
-            Dim sProxyType As String = CType(oRegKey.GetValue("ProxyType", String.Empty), String).ToUpper
+        Using oRegKey As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\" & _applicationName, False)
+            If Not oRegKey Is Nothing Then
+                'Grab the proxy type
+                Dim sProxyType As String = CType(oRegKey.GetValue("ProxyType", String.Empty), String).ToUpper
 
-            'Switch on the proxy type
-            Select Case sProxyType
-                Case "SYSTEMDEFAULT"
-                    Return WebProxy.GetDefaultProxy
-                Case "MANUAL"
-                    ' ProxyServer and ProxyPort need to be present: an empty or non-numeric
-                    ' ProxyPort makes the Integer conversion throw.
-                    Dim oProxy As New WebProxy(CType(oRegKey.GetValue("ProxyServer", String.Empty), String), _
-                        CType(oRegKey.GetValue("ProxyPort", String.Empty), Integer))
-                    ' Credentials are attached only when this value converts to True; a missing
-                    ' value means none.
-                    Dim bProxyAuthentication As Boolean = CType(oRegKey.GetValue("ProxyCredentialsRequired", False), Boolean)
-                    If bProxyAuthentication Then
-                        'Define credentials
-                        Dim oProxyCredentials As New NetworkCredential( _
-                            CType(oRegKey.GetValue("ProxyUser", String.Empty), String), _
-                            CType(oRegKey.GetValue("ProxyPassword", String.Empty), String))
-                        oProxy.Credentials = oProxyCredentials
-                    End If
-                    Return oProxy
-                Case "NONE"
-                    'No proxy required
+                'Switch on the proxy type
+                Select Case sProxyType
+                    Case "SYSTEMDEFAULT"
+                        Return WebProxy.GetDefaultProxy
+                    Case "MANUAL"
+                        ' ProxyServer and ProxyPort need to be present: an empty or non-numeric
+                        ' ProxyPort makes the Integer conversion throw.
+                        Dim oProxy As New WebProxy(CType(oRegKey.GetValue("ProxyServer", String.Empty), String), _
+                            CType(oRegKey.GetValue("ProxyPort", String.Empty), Integer))
+                        ' Credentials are attached only when this value converts to True; a missing
+                        ' value means none.
+                        Dim bProxyAuthentication As Boolean = CType(oRegKey.GetValue("ProxyCredentialsRequired", False), Boolean)
+                        If bProxyAuthentication Then
+                            'Define credentials
+                            Dim oProxyCredentials As New NetworkCredential( _
+                                CType(oRegKey.GetValue("ProxyUser", String.Empty), String), _
+                                CType(oRegKey.GetValue("ProxyPassword", String.Empty), String))
+                            oProxy.Credentials = oProxyCredentials
+                        End If
+                        Return oProxy
+                    Case "NONE"
+                        'No proxy required
+                        Return Nothing
+                    Case Else
                     Return Nothing
-                Case Else
-                Return Nothing
-            End Select
-        End If
+                End Select
+            End If
+        End Using
         'No proxy details available - return nothing
         Return Nothing
     End Function

@@ -52,9 +52,12 @@ Public Class ProcessManagement
                 Else
                     Return False
                 End If
+            Catch ex As System.ComponentModel.Win32Exception
+                ' A refused Kill, such as access denied, is judged by the next pass, which returns
+                ' False while the process still exists.
             Catch ex As Exception
-                ' Any exception, including GetProcessById failing once the process has exited,
-                ' counts as terminated.
+                ' Any other exception, including GetProcessById failing once the process has
+                ' exited, counts as terminated.
                 Return True
             End Try
             System.Threading.Thread.Sleep(1000)

@@ -29,10 +29,11 @@ Public Class SetupWizard_Finish
 
         ' Reads the InstallationPath value from the HKLM key named after the application. The key
         ' is opened even when launching is unchecked.
-        Dim regKey As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\" & SetupWizard_Initialise.sApplicationName)
-        If chkLaunch.Checked Then
-            Process.Start(System.IO.Path.Combine(CStr(regKey.GetValue("InstallationPath")), "belsavio.exe"))
-        End If
+        Using regKey As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\" & SetupWizard_Initialise.sApplicationName)
+            If chkLaunch.Checked Then
+                Process.Start(System.IO.Path.Combine(CStr(regKey.GetValue("InstallationPath")), "belsavio.exe"))
+            End If
+        End Using
     End Sub
 End Class
 End Namespace

@@ -33,6 +33,8 @@ Public Class SetupWizard_Initialise
     <System.STAThread()> Public Shared Sub Main()
         'Set up and run the app
         sApplicationName = "BelsaVio"
+        ' Visual styles take effect only for controls created after this call.
+        System.Windows.Forms.Application.EnableVisualStyles()
         ' sApplicationName must be set before the wizard is created, because this constructor and
         ' step constructors such as SetupWizard_Finish read it.
         Dim sw As New SetupWizard_Initialise
@@ -45,7 +47,6 @@ Public Class SetupWizard_Initialise
             .FirstStepName = "Introduction"
         End With
 
-        System.Windows.Forms.Application.EnableVisualStyles()
         System.Windows.Forms.Application.DoEvents()
 
         System.Windows.Forms.Application.Run(sw)

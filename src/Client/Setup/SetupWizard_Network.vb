@@ -36,7 +36,8 @@ Public Class SetupWizard_Network
         Else
             frmConnectionTest.ProxyType = BelsaVio.Client.Common.DownloadHelper.ProxySetting.Manual
             frmConnectionTest.ProxyAddress = txtProxy.Text
-            ' The port text must be a whole number. CInt throws on empty or non-numeric text.
+            ' The port text must be a whole number. CInt throws on empty or non-numeric text, which
+            ' ValidateStep refuses before it gets here.
             frmConnectionTest.ProxyPort = CInt(txtPort.Text)
             ' Without authentication the credentials are never set on the test dialog.
             If chkAuthentication.Checked = True Then
@@ -59,6 +60,12 @@ Public Class SetupWizard_Network
     End Sub
 
     Private Sub SetupWizard_Network_ValidateStep(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.ValidateStep
+        ' The connection test and the installation read a manual proxy's port as a number.
+        If rbManual.Checked And Not IsNumeric(txtPort.Text) Then
+            e.Cancel = True
+            MsgBox("Please enter the port of the proxy server as a number.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "Invalid port!")
+            Exit Sub
+        End If
         If blnConnectionTestCompleted = False Then
             If MsgBox("We recommend that your internet connection is tested before you proceed. Would you like to test it now?", MsgBoxStyle.YesNo Or MsgBoxStyle.Information, "Run the connection test?") = MsgBoxResult.Yes Then
                 ' Cancel is set before the test, so the user leaves the step only if the test

@@ -40,6 +40,7 @@ Partial Public Class SetupWizard_Path : Inherits WizardFramework.BaseInteriorSte
                 txtInstallationPath.Text = Path.Combine(.SelectedPath, SetupWizard_Initialise.sApplicationName)
             End If
         End With
+        oFolderBrowser.Dispose()
     End Sub
 
     Private Sub SetupWizard_Path_ValidateStep(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.ValidateStep
@@ -62,8 +63,8 @@ Partial Public Class SetupWizard_Path : Inherits WizardFramework.BaseInteriorSte
 
         ' If the last path segment isn't already the application name (ignoring case), it is
         ' appended: with name "App", "D:\Tools" becomes "D:\Tools\App" while "d:\tools\app" is
-        ' kept.
-        If String.Compare(Path.Combine(Path.GetDirectoryName(sApplicationPath), sApplicationName), sApplicationPath, True) <> 0 _
+        ' kept. A drive root such as "D:\" has no parent folder and becomes "D:\App".
+        If String.Compare(Path.Combine(If(Path.GetDirectoryName(sApplicationPath), ""), sApplicationName), sApplicationPath, True) <> 0 _
             Then txtInstallationPath.Text = Path.Combine(sApplicationPath, sApplicationName)
     End Sub
 

@@ -57,16 +57,16 @@ Public Class DownloadHelperTests
     Public Sub CompletesWhenTheServerGivesNoDate()
         Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         listener.Start()
-        Dim server As Task = Task.Run(Sub()
-                                          Using client As Net.Sockets.TcpClient = listener.AcceptTcpClient()
-                                              Dim stream As Net.Sockets.NetworkStream = client.GetStream()
-                                              Dim request As New StreamReader(stream)
-                                              Do While request.ReadLine() <> ""
-                                              Loop
-                                              Dim response() As Byte = Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Length: 5" & vbCrLf & "Connection: close" & vbCrLf & vbCrLf & "fresh")
-                                              stream.Write(response, 0, response.Length)
-                                          End Using
-                                      End Sub)
+        Task.Run(Sub()
+                     Using client As Net.Sockets.TcpClient = listener.AcceptTcpClient()
+                         Dim stream As Net.Sockets.NetworkStream = client.GetStream()
+                         Dim request As New StreamReader(stream)
+                         Do While request.ReadLine() <> ""
+                         Loop
+                         Dim response() As Byte = Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Length: 5" & vbCrLf & "Connection: close" & vbCrLf & vbCrLf & "fresh")
+                         stream.Write(response, 0, response.Length)
+                     End Using
+                 End Sub)
         Dim dl As DownloadHelper = Helper()
         dl.ProxyType = DownloadHelper.ProxySetting.Manual
         dl.ProxyAddress = "127.0.0.1"

@@ -15,7 +15,7 @@ Partial Public Class SetupWizard_AdditionalTasks
         Me.StepDescription = "Which additional tasks should be performed?"
     End Sub
 
-    Private Sub SetupWizard_Confirmation_ShowStep(ByVal sender As System.Object, ByVal e As BelsaVio.WizardFramework.ShowStepEventArgs) Handles MyBase.ShowStep
+    Private Sub SetupWizard_AdditionalTasks_ShowStep(ByVal sender As System.Object, ByVal e As BelsaVio.WizardFramework.ShowStepEventArgs) Handles MyBase.ShowStep
         Wizard.NextText = "Next >"
     End Sub
 

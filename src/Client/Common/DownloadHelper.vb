@@ -165,11 +165,11 @@ Namespace Client.Common
                     End If
 
                     ' Get transfer rate
-                    Dim transerRate As Long = CLng(_totalBytesRead / ts.TotalSeconds)
+                    Dim currentTransferRate As Long = CLng(_totalBytesRead / ts.TotalSeconds)
                     ' Samples from the first 200 ms are skipped because the very short elapsed
                     ' time makes them erratic.
                     If ts.TotalMilliseconds > 200 Then
-                        _transferRateList.Add(transerRate)
+                        _transferRateList.Add(currentTransferRate)
                     End If
 
                     ' Get average for the transfer rate
@@ -222,8 +222,8 @@ Namespace Client.Common
                 For Each lng In _transferRateList
                     lngTotal += lng
                 Next
-                ' Called only after 500 ms, when the sample just added at 158 guarantees Count is
-                ' at least 1.
+                ' Called only after 500 ms, when the sample that OnDownloadProgress has just added
+                ' guarantees Count is at least 1.
                 Return CLng(lngTotal / _transferRateList.Count)
             End Function
 
@@ -281,7 +281,7 @@ Namespace Client.Common
             ''' </summary>
             Public Property RemoteDirectoryPath() As String
                 Get
-                    Return CStr(m_ServerAddress)
+                    Return m_ServerAddress
                 End Get
                 Set(ByVal Value As String)
                     m_ServerAddress = Value

@@ -103,8 +103,8 @@ Namespace WizardFramework
         ''' matching order, so each key stays paired with its step.
         ''' </summary>
         Public Overloads Sub CopyTo(ByVal wsc As WizardStepDictionary, ByVal index As Integer)
-            Dim IEnum As IEnumerator = CType(Keys, IEnumerable).GetEnumerator()
-            Dim IEnumV As IEnumerator = CType(Values, IEnumerable).GetEnumerator()
+            Dim IEnum As IEnumerator = Keys.GetEnumerator()
+            Dim IEnumV As IEnumerator = Values.GetEnumerator()
             Dim Count As Integer = Me.Count
             For i As Integer = 0 To index - 1
                 IEnum.MoveNext()
@@ -132,9 +132,9 @@ Namespace WizardFramework
         ''' dictionary.
         ''' </summary>
         Public Function Clone() As WizardStepDictionary
-            Dim clonedWizardStepDicionary As New WizardStepDictionary
-            clonedWizardStepDicionary.innerHash = CType(innerHash.Clone, Hashtable)
-            Return clonedWizardStepDicionary
+            Dim clonedWizardStepDictionary As New WizardStepDictionary
+            clonedWizardStepDictionary.innerHash = CType(innerHash.Clone, Hashtable)
+            Return clonedWizardStepDictionary
         End Function
 
         Private Function ICloneable_Clone() As Object Implements ICloneable.Clone

@@ -85,7 +85,6 @@ Public Class GlobalSettings
     'Get a setting from the registry
     Private Shared Function GetSettingFromRegistry() As String
         Dim oRegKey As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\" & _applicationName, False)
-        Dim sReturnValue As String
         Dim sProxyType As String = CType(oRegKey.GetValue("ProxyType", String.Empty), String)
 
     End Function

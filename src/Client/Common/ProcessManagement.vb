@@ -38,11 +38,9 @@ Public Class ProcessManagement
     End Function
 
     Public Shared Function TerminateProcess(ByVal processID As Integer) As Boolean
-        Dim bAbort As Boolean
         ' Passes 0 and 1 ask the main window to close, pass 2 kills, pass 3 returns False if the
         ' process still exists; each pass waits one second.
         For i As Integer = 0 To 3
-            bAbort = False
             Try
                 Dim oProcess As Process = Process.GetProcessById(processID)
                 If i < 2 Then

@@ -48,7 +48,7 @@ Namespace Global.IWshRuntimeLibrary
 		''' DispId -4 marks the COM enumeration member; the custom marshaler exposes that enumerator
 		''' as IEnumerator for For Each.
 		''' </summary>
-		<MethodImpl(MethodImplOptions.InternalCall), DispId(-4), TypeLibFunc(CType(65, Short))>  _
+		<MethodImpl(MethodImplOptions.InternalCall), DispId(-4), TypeLibFunc(TypeLibFuncFlags.FRestricted Or TypeLibFuncFlags.FHidden)>  _
 		Public Overridable Function GetEnumerator() As  _
 			<MarshalAs(UnmanagedType.CustomMarshaler,  _
 			MarshalType:="System.Runtime.InteropServices.CustomMarshalers.EnumeratorToEnumVariantMarshaler, CustomMarshalers, Version=1.0.5000.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a")> Global.System.Collections.IEnumerator Implements Global.System.Collections.IEnumerable.GetEnumerator

@@ -19,8 +19,7 @@ Public Class SetupWizard_License
 
 		' Attempt to load the license agreement text from the current assembly.
 		Dim currentAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-		Dim currentAssemblyName As String = currentAssembly.GetName().Name.ToString()
-		Dim resourceStream As System.IO.Stream = currentAssembly.GetManifestResourceStream(String.Format("LicenseAgreement.txt", currentAssemblyName))
+		Dim resourceStream As System.IO.Stream = currentAssembly.GetManifestResourceStream("LicenseAgreement.txt")
 		' Without the resource, the designer's placeholder text stays.
 		If Not resourceStream Is Nothing Then
 

@@ -731,7 +731,7 @@ Namespace Client.Common
                     Do While Not m_blnCancel
 
                         ' Read the next chunk of file from the buffer
-                        Dim iCount As Long = remoteStream.Read(bytesIn, 0, m_BufferSize)
+                        Dim iCount As Integer = remoteStream.Read(bytesIn, 0, m_BufferSize)
 
                         ' No more? DL is done!
                         If iCount <= 0 Then Exit Do
@@ -740,7 +740,7 @@ Namespace Client.Common
                         _totalBytesRead += iCount
 
                         ' Write the data to the file
-                        localFile.Write(bytesIn, 0, CType(iCount, Integer))
+                        localFile.Write(bytesIn, 0, iCount)
 
                         ' Raise event for progressbar updating
                         OnDownloadProgress(Now)

@@ -128,17 +128,17 @@ Public Class SetupWizard_Installation
         Next
 
         'Save the settings
-        Dim regKey As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\" & sApplicationName)
-        regKey.SetValue("InstallationPath", sInstallationPath)
-        regKey.SetValue("ProxyType", sProxyType)
-        If sProxyType = "MANUAL" Then
-            regKey.SetValue("ProxyServer", oNetwork.txtProxy.Text)
-            regKey.SetValue("ProxyPort", oNetwork.txtPort.Text)
-            regKey.SetValue("ProxyCredentialsRequired", oNetwork.chkAuthentication.Checked)
-            regKey.SetValue("ProxyUser", oNetwork.txtUser.Text)
-            regKey.SetValue("ProxyPassword", oNetwork.txtPassword.Text)
-        End If
-        regKey.Close()
+        Using regKey As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\" & sApplicationName)
+            regKey.SetValue("InstallationPath", sInstallationPath)
+            regKey.SetValue("ProxyType", sProxyType)
+            If sProxyType = "MANUAL" Then
+                regKey.SetValue("ProxyServer", oNetwork.txtProxy.Text)
+                regKey.SetValue("ProxyPort", oNetwork.txtPort.Text)
+                regKey.SetValue("ProxyCredentialsRequired", oNetwork.chkAuthentication.Checked)
+                regKey.SetValue("ProxyUser", oNetwork.txtUser.Text)
+                regKey.SetValue("ProxyPassword", oNetwork.txtPassword.Text)
+            End If
+        End Using
 
         'Create the shortcuts
         Dim sTargetPath As String = Path.Combine(sInstallationPath, "belsavio.exe")
